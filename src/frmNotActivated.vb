@@ -1,0 +1,18 @@
+Public Class frmNotActivated
+
+    Private Sub frmNotActivated_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+    End Sub
+
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        ' The control box is hidden, so OK is the visible way to close.
+        Me.Close()
+    End Sub
+
+    Private Sub lblPolarWebsite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblPolarWebsite.Click
+
+        ' The URL is kept apart from the label text, so change both together.
+        System.Diagnostics.Process.Start("http://www.eltalio.example")
+
+    End Sub
+End Class
