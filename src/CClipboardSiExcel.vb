@@ -88,7 +88,7 @@ Public Class CClipboardSiExcel
 
         strTemp = ""
         dataObj = System.Windows.Forms.Clipboard.GetDataObject
-        If dataObj.GetDataPresent(System.Windows.Forms.DataFormats.Text) Then
+        If dataObj IsNot Nothing AndAlso dataObj.GetDataPresent(System.Windows.Forms.DataFormats.Text) Then
             strTemp = dataObj.GetData(System.Windows.Forms.DataFormats.Text)
 
             ' Existing items are replaced only when the identifier appears somewhere in the text.
@@ -120,7 +120,7 @@ Public Class CClipboardSiExcel
 
         strTemp = ""
         dataObj = System.Windows.Forms.Clipboard.GetDataObject
-        If dataObj.GetDataPresent(System.Windows.Forms.DataFormats.Text) Then
+        If dataObj IsNot Nothing AndAlso dataObj.GetDataPresent(System.Windows.Forms.DataFormats.Text) Then
             strTemp = dataObj.GetData(System.Windows.Forms.DataFormats.Text)
         End If
 

@@ -5,13 +5,13 @@ Public Class CPSecSecurity
 
     Private Declare Function PSecGetDllVersionString Lib "PSec.dll" (ByRef strTarget As Byte, ByVal nTargetSizeMax As Integer) As <MarshalAs(UnmanagedType.I1)> Boolean
     Private Declare Function PSecGetFlexVer Lib "PSec.dll" Alias "PSecGetFlexVer" (ByRef pStrOut As Byte, ByVal nStrOutMax As Integer) As <MarshalAs(UnmanagedType.I1)> Boolean
-    Private Declare Function PSecGetFlexLicence Lib "PSec.dll" (ByRef strFeature As String, ByRef strFeatureMinVer As String, ByRef strLicenceFileList As String, ByVal bQuietOnError As Boolean) As <MarshalAs(UnmanagedType.I1)> Boolean
-    Private Declare Function PSecReleaseFlexLicence Lib "PSec.dll" (ByRef strFeature As String) As <MarshalAs(UnmanagedType.I1)> Boolean
-    Private Declare Function PSecHasClaimedFlexLicence Lib "PSec.dll" (ByRef strFeature As String) As <MarshalAs(UnmanagedType.I1)> Boolean
-    Private Declare Function PSecGetFlexLicenceeName Lib "PSec.dll" (ByRef strFeature As String, ByRef pStrTarget As Byte, ByVal nStrTargetSizeMax As Integer) As <MarshalAs(UnmanagedType.I1)> Boolean
-    Private Declare Function PSecGetFlexLicenceData Lib "PSec.dll" (ByRef strFeature As String, ByRef pStrTarget As Byte, ByVal nStrTargetSizeMax As Integer) As <MarshalAs(UnmanagedType.I1)> Boolean
-    Private Declare Function PSecGetFlexLicenceDaysRemaining Lib "PSec.dll" (ByRef strFeature As String, ByRef pnDays As Integer) As <MarshalAs(UnmanagedType.I1)> Boolean
-    Private Declare Function PSecIsFlexDemonstrationLicence Lib "PSec.dll" (ByRef strFeature As String, ByRef pnDemoFlag As Integer) As <MarshalAs(UnmanagedType.I1)> Boolean
+    Private Declare Function PSecGetFlexLicence Lib "PSec.dll" (ByVal strFeature As String, ByVal strFeatureMinVer As String, ByVal strLicenceFileList As String, ByVal bQuietOnError As Boolean) As <MarshalAs(UnmanagedType.I1)> Boolean
+    Private Declare Function PSecReleaseFlexLicence Lib "PSec.dll" (ByVal strFeature As String) As <MarshalAs(UnmanagedType.I1)> Boolean
+    Private Declare Function PSecHasClaimedFlexLicence Lib "PSec.dll" (ByVal strFeature As String) As <MarshalAs(UnmanagedType.I1)> Boolean
+    Private Declare Function PSecGetFlexLicenceeName Lib "PSec.dll" (ByVal strFeature As String, ByRef pStrTarget As Byte, ByVal nStrTargetSizeMax As Integer) As <MarshalAs(UnmanagedType.I1)> Boolean
+    Private Declare Function PSecGetFlexLicenceData Lib "PSec.dll" (ByVal strFeature As String, ByRef pStrTarget As Byte, ByVal nStrTargetSizeMax As Integer) As <MarshalAs(UnmanagedType.I1)> Boolean
+    Private Declare Function PSecGetFlexLicenceDaysRemaining Lib "PSec.dll" (ByVal strFeature As String, ByRef pnDays As Integer) As <MarshalAs(UnmanagedType.I1)> Boolean
+    Private Declare Function PSecIsFlexDemonstrationLicence Lib "PSec.dll" (ByVal strFeature As String, ByRef pnDemoFlag As Integer) As <MarshalAs(UnmanagedType.I1)> Boolean
     Private Declare Function PSecResetFlexLicenceSearchPathList Lib "PSec.dll" () As <MarshalAs(UnmanagedType.I1)> Boolean
 
     Private Const FLXSTRSIZEMAX As Integer = 255
