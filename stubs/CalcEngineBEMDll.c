@@ -139,8 +139,7 @@ int CalcEngineBEMDLLTerminateCalculation(int bWait)
     if (running) {
         running = 0;
         result = (BEMCalcResult){0};
-        error = (BEMError){0};
-        error.nError = ERR_USER_TERMINATION;
+        Fail(ERR_USER_TERMINATION, 0);
     }
     return 1;
 }
