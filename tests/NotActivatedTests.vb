@@ -6,8 +6,9 @@ Public Class NotActivatedTests
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
         Dim recorded = IO.Path.Combine(folder, "address")
         IO.Directory.CreateDirectory(folder)
-        IO.File.WriteAllText(IO.Path.Combine(folder, "xdg-open"), $"#!/bin/sh{vbLf}printf %s ""$1"" > ""{recorded}.part"" && mv ""{recorded}.part"" ""{recorded}""{vbLf}")
-        Process.Start("chmod", "+x " & IO.Path.Combine(folder, "xdg-open")).WaitForExit()
+        Dim recorder = IO.Path.Combine(folder, "xdg-open")
+        IO.File.WriteAllText(recorder, $"#!/bin/sh{vbLf}printf %s ""$1"" > ""{recorded}.part"" && mv ""{recorded}.part"" ""{recorded}""{vbLf}")
+        Process.Start("chmod", "+x " & recorder).WaitForExit()
         Dim path = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", folder & IO.Path.PathSeparator & path)
 
