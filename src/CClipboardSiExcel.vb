@@ -85,6 +85,7 @@ Public Class CClipboardSiExcel
         Dim strTemp As String
         Dim dataObj As System.Windows.Forms.IDataObject
         Dim strArrayField() As String
+        Dim clsPasted As New CClipboardSiExcel
 
         strTemp = ""
         dataObj = System.Windows.Forms.Clipboard.GetDataObject
@@ -96,16 +97,16 @@ Public Class CClipboardSiExcel
             If InStr(strTemp, _strClipboardInformationIdentifier) > 0 Then
                 strArrayValues = Split(strTemp, _strClipboardInformationDelimiter)
 
-                ClipboardInformation = Nothing
-
                 For iRow = 0 To UBound(strArrayValues)
                     If InStr(strArrayValues(iRow), "=") > 0 Then
                         strArrayField = Split(strArrayValues(iRow), "=")
-                        ' CDbl throws on a value that is not numeric. Only the part between the
-                        ' first and second "=" is read.
-                        AddItem(strArrayField(0), CDbl(strArrayField(1)))
+                        ' CDbl throws on a value that is not numeric, and the existing items are
+                        ' then kept. Only the part between the first and second "=" is read.
+                        clsPasted.AddItem(strArrayField(0), CDbl(strArrayField(1)))
                     End If
                 Next
+
+                ClipboardInformation = clsPasted.ClipboardInformation
 
             End If
 
