@@ -111,8 +111,6 @@ Public Class CCalcEngine
     Private Const nIDEmpty As Integer = 0
     ''' <summary>
     ''' Each value in a BEMGenCalcDataStructure is tagged with one of these IDs.
-    ''' GenCalc_ParameterToFieldID repeats many of these numbers as literals, so a changed ID must
-    ''' be changed there too.
     ''' </summary>
     Private Const nIDnTRConfig As Integer = 1
     Private Const nIDnDimenesionUnits As Integer = 2
@@ -610,86 +608,85 @@ Public Class CCalcEngine
 	End Function
 
 	''' <summary>
-	''' Maps a parameter name to its engine field ID, ignoring case; the caller trims the name. Each
-	''' number equals the matching nID constant, e.g. W1 gives 121 as nIDdW1 does. Unlisted names
-	''' return 0. The result is a Double and the caller narrows it with CInt.
+	''' Maps a parameter name to its engine field ID, ignoring case; the caller trims the name.
+	''' Unlisted names return 0. The result is a Double and the caller narrows it with CInt.
 	''' </summary>
 	Private Function GenCalc_ParameterToFieldID(ByVal strParameterName As String) As Double
 		Dim dblValue As Double
 		dblValue = 0
 		Select Case UCase(strParameterName)
 			Case "H1"
-				dblValue = 1000
+				dblValue = nIDdH1
 			Case "ER1"
-				dblValue = 1100
+				dblValue = nIDdER1
 			Case "H2"
-				dblValue = 1001
+				dblValue = nIDdH2
 			Case "ER2"
-				dblValue = 1101
+				dblValue = nIDdER2
 			Case "H3"
-				dblValue = 1002
+				dblValue = nIDdH3
 			Case "ER3"
-				dblValue = 1102
+				dblValue = nIDdER3
 			Case "H4"
-				dblValue = 1003
+				dblValue = nIDdH4
 			Case "ER4"
-				dblValue = 1103
+				dblValue = nIDdER4
 			Case "W1"
-				dblValue = 121
+				dblValue = nIDdW1
 			Case "W2"
-				dblValue = 120
+				dblValue = nIDdW2
 			Case "S1"
-				dblValue = 123
+				dblValue = nIDdS1
 			Case "T1"
-				dblValue = 122
+				dblValue = nIDdT1
 			Case "T2"
-				dblValue = 124
+				dblValue = nIDdT2
 			Case "T3"
-				dblValue = 125
+				dblValue = nIDdT3
 			Case "CGS1"
-				dblValue = 140
+				dblValue = nIDdCGS1
 			Case "CGS2"
-				dblValue = 141
+				dblValue = nIDdCGS2
 			Case "O1"
-				dblValue = 1300
+				dblValue = nIDdO1
 			Case "D1"
-				dblValue = 200
+				dblValue = nIDdD1
 			Case "G1"
-				dblValue = 202
+				dblValue = nIDdG1
 			Case "G2"
-				dblValue = 201
+				dblValue = nIDdG2
 			Case "RER"
-				dblValue = 21
+				dblValue = nIDdRER
 			Case "C1"
-				dblValue = 1401
+				dblValue = nIDdC1
 			Case "C2"
-				dblValue = 1400
+				dblValue = nIDdC2
 			Case "C3"
-				dblValue = 1402
+				dblValue = nIDdC3
 			Case "C4"
-				dblValue = 1403
+				dblValue = nIDdC4
 			Case "CER"
-				dblValue = 1450
+				dblValue = nIDdCER
 			Case "CS1"
-				dblValue = 1405
+				dblValue = nIDdCS1
 			Case "CS2"
-				dblValue = 1404
+				dblValue = nIDdCS2
 			Case "CS3"
-				dblValue = 1406
+				dblValue = nIDdCS3
 			Case "CS4"
-				dblValue = 1407
+				dblValue = nIDdCS4
 			Case "CSER"
-				dblValue = 1452
+				dblValue = nIDdCSER
 			Case "TC"
-				dblValue = 600
+				dblValue = nIDdTC
 			Case "TAND"
-				dblValue = 601
+				dblValue = nIDdTAND
 			Case "FMIN"
-				dblValue = 602
+				dblValue = nIDdFMIN
 			Case "FMAX"
-				dblValue = 603
+				dblValue = nIDdFMAX
 			Case "FSTEPS"
-				dblValue = 604
+				dblValue = nIDnFSTEPS
 		End Select
 		GenCalc_ParameterToFieldID = dblValue
 	End Function
