@@ -455,7 +455,7 @@ Public Class CCalcEngine
 	''' </summary>
 	Private Sub BEMErrorHandler(ByRef udtBEMErrorStructure As BEMErrorStructure)
 
-		Dim bytErrStr(255) As Byte
+		Dim bytErrStr(STRSIZEMAX) As Byte
 		Dim strErrStr As String
 		CalcEngineBEMDLLGetError(udtBEMErrorStructure)
 		' Passing bytErrStr(0) ByRef gives the engine the start of the 256-byte buffer.
@@ -697,7 +697,7 @@ Public Class CCalcEngine
 	''' way, so the caller can always test its code.
 	''' </summary>
 	Private Sub BEMErrorHandler_GenCalc(ByRef udtBEMError As BEMErrorStructure, ByVal blnDisplayMessageOnError As Boolean)
-		Dim bytErrStr(255) As Byte
+		Dim bytErrStr(STRSIZEMAX) As Byte
 		Dim strErrStr As String
 		CalcEngineBEMDLLGetError(udtBEMError)
 		CalcEngineBEMDLLGetErrorAsString(udtBEMError, bytErrStr(0), STRSIZEMAX)
