@@ -735,18 +735,12 @@ Public Class CCalcEngine
 			Select Case udtBEMGenCalcData(nLCV).nFieldID
 				Case nIDnTRConfig
 					dblStructureNumber = udtBEMGenCalcData(nLCV).dData
-				Case nIDdC2
-					Dim dblPrevious_C2 As Double
-					dblPrevious_C2 = udtBEMGenCalcData(nLCV).dData
 				Case nIDdC1
 					dblC1 = udtBEMGenCalcData(nLCV).dData
 				Case nIDdC3
 					dblC3 = udtBEMGenCalcData(nLCV).dData
 				Case nIDdC4
 					dblC4 = udtBEMGenCalcData(nLCV).dData
-				Case nIDdCS2
-					Dim dblPrevious_CS2 As Double
-					dblPrevious_CS2 = udtBEMGenCalcData(nLCV).dData
 				Case nIDdCS1
 					dblCS1 = udtBEMGenCalcData(nLCV).dData
 				Case nIDdCS3
@@ -1088,8 +1082,7 @@ Public Class CCalcEngine
     ''' an engine error of BEM_ERROR_USER_REQUEST_TERMINATION as a user termination.
     ''' </summary>
     Public Shared Sub BEMTerminateCalculation()
-        Dim blnRet As Boolean
-        blnRet = CalcEngineBEMDLLTerminateCalculation(False)
+        CalcEngineBEMDLLTerminateCalculation(False)
     End Sub
 
 End Class
