@@ -184,10 +184,10 @@ Public Class frmSiExcelEngine
                         _intCalcEngineLicence = CInt(dblValue)
 
                     Case CLIPBOARD_FIELD_STRUCTURE_NUMBER
-                        _udtBEMGenericCalculationInput.dblStructureNumber = CDbl(dblValue)
+                        _udtBEMGenericCalculationInput.dblStructureNumber = dblValue
 
                     Case CLIPBOARD_FIELD_CALCULATE_MODE
-                        _udtBEMGenericCalculationInput.dblCalculateMode = CDbl(dblValue)
+                        _udtBEMGenericCalculationInput.dblCalculateMode = dblValue
 
                     Case CLIPBOARD_FIELD_THREAD_SLEEP
                         ' Overrides the 100 ms default set in Load. This value is used by the
