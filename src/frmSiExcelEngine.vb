@@ -110,7 +110,7 @@ Public Class frmSiExcelEngine
 
         Dim iParameter As Integer
 
-        Dim blnSuppressPopUpWarningMessage As Boolean
+        Dim blnGenCalcUserTermination As Boolean
 
         _udtBEMGenericCalculationInput.blnDisplayMessageOnError = True
         ' The structure number arrives as a Double and is converted with CInt before the name
@@ -139,9 +139,9 @@ Public Class frmSiExcelEngine
 
         lblParameters.Text = _udtBEMGenericCalculationInput.strProgressMessage
 
-        blnSuppressPopUpWarningMessage = False
+        blnGenCalcUserTermination = False
 
-        Call _CE.GenCalc_Lossless(_udtBEMGenericCalculationInput, _udtBEMStdCalcResult, blnSuppressPopUpWarningMessage)
+        Call _CE.GenCalc_Lossless(_udtBEMGenericCalculationInput, _udtBEMStdCalcResult, blnGenCalcUserTermination)
 
     End Sub
 
