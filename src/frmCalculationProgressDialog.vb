@@ -72,7 +72,7 @@ Public Class frmCalculationProgressDialog
 
     End Sub
 
-    Private Sub frmSICalculationProgress_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmCalculationProgressDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         With Me
             .Cursor = Cursors.WaitCursor
